@@ -40,11 +40,8 @@ Public Class cls_FileUtilities
     Private Declare Function PlaySound Lib "winmm.dll" Alias "PlaySound" (ByVal pszSound As Byte(), ByVal hMod As Short, ByVal fdwSound As Long) As Boolean
 
     ' INI file handling
-    Private Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Int32, ByVal lpFileName As String) As Int32
 
-    Private Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Int32
 
-    Private Declare Function DeletePrivateProfileSection Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal Section As String, ByVal NoKey As Int32, ByVal NoSetting As Int32, ByVal FileName As String) As Int32
 
     Public Function OneGulp(mFile As String) As String
         Dim mStreamReader As IO.StreamReader

@@ -1,0 +1,2 @@
+Public Class cls_NGSRegistry
+End Class
