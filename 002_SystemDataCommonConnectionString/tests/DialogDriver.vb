@@ -10,9 +10,11 @@ Imports Xunit
 Friend Module DialogDriver
 
     Private oFailure As Exception
+    Private ReadOnly oTimers As New List(Of Timer)
 
     Friend Sub OnNextForm(ByVal fMatch As Func(Of Form, Boolean), ByVal fAction As Action(Of Form))
         Dim oTimer As New Timer With {.Interval = 100}
+        oTimers.Add(oTimer)
         AddHandler oTimer.Tick, Sub()
                                     Dim oForm As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible AndAlso fMatch(f))
                                     If oForm Is Nothing Then Return
@@ -43,9 +45,22 @@ Friend Module DialogDriver
     ''' </summary>
     Friend Function ShowDialog(ByVal oDialog As DBConnectionDialog, ByVal fAction As Action(Of DBConnectionDialogForm, ConnectionEditorBase)) As DialogResult
         oFailure = Nothing
+        ' A dialog still open after 60 s (say an unexpected message box) fails the test instead of
+        ' hanging it.
+        OnNextForm(Function(f) False, Nothing)
+        Dim oWatchdog As Timer = oTimers.Last
+        oWatchdog.Interval = 60000
+        AddHandler oWatchdog.Tick, Sub()
+                                       oFailure = New TimeoutException("dialog still open")
+                                       For Each oForm As Form In Application.OpenForms.Cast(Of Form).Reverse.ToList
+                                           oForm.Close()
+                                       Next
+                                   End Sub
         OnNextForm(Function(f) TypeOf f Is DBConnectionDialogForm,
                    Sub(f) fAction(CType(f, DBConnectionDialogForm), CType(f, DBConnectionDialogForm).BodyPanel.Controls.Cast(Of ConnectionEditorBase).FirstOrDefault()))
         Dim eResult As DialogResult = oDialog.ShowDialog()
+        oTimers.ForEach(Sub(t) t.Dispose())
+        oTimers.Clear()
         If oFailure IsNot Nothing Then Throw New Exception("dialog action failed", oFailure)
         Return eResult
     End Function
