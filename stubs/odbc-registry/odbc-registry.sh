@@ -35,4 +35,4 @@ write_key() {
 
 write_key "/etc/mono/registry/LocalMachine/software/odbc/odbcinst.ini/odbc drivers" -d
 write_key "/etc/mono/registry/LocalMachine/software/odbc/odbc.ini/odbc data sources" -l
-write_key "$HOME/.mono/registry/CurrentUser/software/odbc/odbc.ini/odbc data sources" -h
+write_key "${HOME:-$(getent passwd "$(id -u)" | cut -d: -f6)}/.mono/registry/CurrentUser/software/odbc/odbc.ini/odbc data sources" -h
