@@ -3,26 +3,26 @@
 ''' </summary>
 Public Class clsThisApp
 
-    Private ReadOnly sLocation As String = Reflection.Assembly.GetExecutingAssembly().Location
+    Private ReadOnly oAssembly As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
 
     ''' <summary>
     ''' Folder of AdvancedSQLSVC.exe, without trailing separator.
     ''' </summary>
     Public ReadOnly Property AppPath As String
         Get
-            Return IO.Path.GetDirectoryName(sLocation)
+            Return IO.Path.GetDirectoryName(oAssembly.Location)
         End Get
     End Property
 
     Public ReadOnly Property ExeName As String
         Get
-            Return IO.Path.GetFileName(sLocation)
+            Return IO.Path.GetFileName(oAssembly.Location)
         End Get
     End Property
 
     Public ReadOnly Property ExeVersion As String
         Get
-            Return Reflection.Assembly.GetExecutingAssembly().GetName().Version.ToString
+            Return oAssembly.GetName().Version.ToString
         End Get
     End Property
 
