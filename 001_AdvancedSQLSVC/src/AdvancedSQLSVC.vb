@@ -74,6 +74,8 @@ Public Class AdvancedSQLSVC
         iERR = 30
         Try
             ' --- Beenden aller Instanz Klassen
+            ' A start still waiting on its timer is called off; OnStart makes a new timer.
+            iERR = 35 : If tm_StartRedundance IsNot Nothing Then tm_StartRedundance.Stop()
             iERR = 40 : sub_ThreadingStop()
 
             iERR = 50

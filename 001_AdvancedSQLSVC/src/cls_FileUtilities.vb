@@ -37,7 +37,9 @@ Public Class cls_FileUtilities
     Private Declare Function GetShortPathName Lib "kernel32" Alias "GetShortPathNameA" (ByVal lpszLongPath As String, ByVal lpszShortPath As String, ByVal cchBuffer As Long) As Int32
 
     ' Win API function for playing a sound from memory.
-    Private Declare Function PlaySound Lib "winmm.dll" Alias "PlaySound" (ByVal pszSound As Byte(), ByVal hMod As Short, ByVal fdwSound As Long) As Boolean
+    Private Declare Function PlaySound Lib "winmm.dll" Alias "PlaySound" (ByVal pszSound As IntPtr, ByVal hMod As IntPtr, ByVal fdwSound As Integer) As Boolean
+    ' The sound playing now, pinned until the next one replaces it.
+    Private mWavHandle As Runtime.InteropServices.GCHandle
 
     ' INI file handling
 
@@ -54,7 +56,7 @@ Public Class cls_FileUtilities
             mText = mStreamReader.ReadToEnd
 
         Catch ex As Exception
-
+            Throw
         Finally
             If Not (mStreamReader Is Nothing) Then mStreamReader.Close()
         End Try
@@ -119,7 +121,7 @@ Public Class cls_FileUtilities
 
     Public Function ReadLine(mfile As String, line As Integer) As String
         Try
-            Dim s As String() = My.Computer.FileSystem.ReadAllText(mfile, System.Text.Encoding.Default).Split(vbCrLf)
+            Dim s As String() = My.Computer.FileSystem.ReadAllText(mfile, System.Text.Encoding.Default).Split({vbCrLf}, StringSplitOptions.None)
             If (line > 0) Then
                 Return s(line - 1)
             ElseIf line < 0 Then
@@ -184,7 +186,7 @@ Public Class cls_FileUtilities
 
         'Delete a line from the file...
         For i = 0 To lines.Length - 1
-            If InStr(sEntry, lines(i)) = 0 Then
+            If InStr(lines(i), sEntry) = 0 Then
                 sw.WriteLine(lines(i))
             End If
         Next
@@ -259,7 +261,7 @@ Public Class cls_FileUtilities
         mInfo = My.Computer.FileSystem.GetFileInfo(mPath)
 
         ' .DOC becomes DOC
-        Return mInfo.Extension.Substring(1, mInfo.Extension.Length - 1)
+        Return mInfo.Extension.TrimStart("."c)
     End Function
 
 
@@ -432,7 +434,7 @@ Public Class cls_FileUtilities
 
 
     Public Function FolderNameOnly(mPath As String) As String
-        Return GetPathOnly(IO.Path.GetDirectoryName(mPath))
+        Return GetPathOnly(mPath)
     End Function 'FolderNameOnly (mPath)
 
 
@@ -582,7 +584,13 @@ Public Class cls_FileUtilities
         ReDim mBytes(CInt(mStream.Length - 1))
         mStream.Read(mBytes, 0, CInt(mStream.Length))
 
-        PlaySound(mBytes, 0, &H2017L)
+        Dim mPinned As Runtime.InteropServices.GCHandle = Runtime.InteropServices.GCHandle.Alloc(mBytes, Runtime.InteropServices.GCHandleType.Pinned)
+        If PlaySound(mPinned.AddrOfPinnedObject, IntPtr.Zero, &H2017) Then
+            If mWavHandle.IsAllocated Then mWavHandle.Free()
+            mWavHandle = mPinned
+        Else
+            mPinned.Free()
+        End If
 
         mStream.Close()
     End Sub ' PlayResourceWav (filename)
@@ -632,7 +640,8 @@ Public Class cls_FileUtilities
 
 
     Public Function CompareHashes(mHash1 As Byte(), mHash2 As Byte()) As Boolean
-        Dim obj As System.Text.Encoding = System.Text.Encoding.ASCII
+        ' Latin-1 maps each byte to its own character, so different hashes never read alike.
+        Dim obj As System.Text.Encoding = System.Text.Encoding.GetEncoding(28591)
         Return obj.GetString(mHash1).Equals(obj.GetString(mHash2))
     End Function
 
@@ -752,8 +761,8 @@ Public Class cls_FileUtilities
         With mInfo
             Return .FileMajorPart & "." &
             .FileMinorPart & "." &
-            .FileBuildPart.ToString.Substring(0, 1) & "." &
-            .FilePrivatePart.ToString.Substring(0, 1)
+            .FileBuildPart & "." &
+            .FilePrivatePart
         End With
     End Function
 
@@ -882,15 +891,20 @@ Public Class cls_FileUtilities
     End Function
 
     Public Sub SaveSerializedObject(mPath As String, obj As Object)
+        ' Serialized in memory first, so an object that can't be saved leaves the old file and
+        ' reaches the caller as an error.
+        Dim formatter = New BinaryFormatter()
+        Dim buffer As New IO.MemoryStream
+        formatter.Serialize(buffer, obj)
+
         If IO.File.Exists(mPath) Then DeleteFile(mPath)
 
-        Dim formatter = New BinaryFormatter()
         Dim stream = New IO.FileStream(mPath, IO.FileMode.Create, IO.FileAccess.ReadWrite)
         Try
-            formatter.Serialize(stream, obj)
-        Catch ex As Exception
+            buffer.WriteTo(stream)
+        Finally
+            stream.Close()
         End Try
-        stream.Close()
     End Sub
 
     Public Function StripTerminator(mString As String) As String
@@ -908,7 +922,7 @@ Public Class cls_FileUtilities
         Dim RandomZahl As Double
         Randomize()
         RandomZahl = Rnd()
-        Klick = CInt((Max - min + 1) * RandomZahl + min)
+        Klick = CInt(Int((Max - min + 1) * RandomZahl + min))
         RandomNumber = Klick
 
     End Function

@@ -8,6 +8,8 @@ Imports System.Threading
 Module mod_Main
     Public gl_bSystemErrorStatus As Boolean = False
     Public gl_bServiceIsServer As Boolean
+    ' Held here for the life of the service, so the mutex is not collected and released.
+    Private appMutex As Mutex
 
     Public Function fkt_main() As Integer
 
@@ -15,7 +17,7 @@ Module mod_Main
         Dim mainName As String = "AdvancedSQLSVCMutex"
         ' A named mutex that stops a second instance. WaitOne(0) does not wait, and End stops the
         ' process at once when another instance holds the mutex.
-        Dim appMutex As New Mutex(False, mainName)
+        appMutex = New Mutex(False, mainName)
         If (appMutex.WaitOne(0, False) = False) Then
             appMutex.Close()
             appMutex = Nothing

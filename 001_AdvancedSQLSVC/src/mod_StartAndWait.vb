@@ -67,7 +67,7 @@ Module mod_StartAndWait
                         iERR = 280 : z.StartInfo.Arguments = sargs
                         ' wmic is not waited for.
                         iERR = 290 : z.Start()
-                        iERR = 300
+                        iERR = 300 : z.Dispose()
                     End If
                     ' A timeout returns 1 even when the program was ended afterwards.
                     iERR = 310 : fkt_startandwait = 1

@@ -86,9 +86,10 @@ Module mod_Sync
             iERR = 120 : Dim dstfiles As System.IO.FileSystemInfo() = dstdir.GetFileSystemInfos()
             ' --- join the source and destination File lists together into a Dictionary
             iERR = 130 : Dim joinedfiles As IDictionary = _
-            New System.Collections.Specialized.HybridDictionary
+            New System.Collections.Specialized.HybridDictionary(IO.Path.DirectorySeparatorChar = "\"c)
             ' Starts with every destination entry. Each name that also exists in the source is
-            ' removed, so whatever is left over exists only in the destination.
+            ' removed, so whatever is left over exists only in the destination. On Windows names
+            ' are matched without regard to case, as its file system does.
             iERR = 140 : For Each u As System.IO.FileSystemInfo In dstfiles
                 iERR = 150 : joinedfiles(u.Name) = u
                 iERR = 160
@@ -237,6 +238,7 @@ Module mod_Sync
                 If TypeOf u Is System.IO.FileInfo Then
                     Try
                         Console.WriteLine("delete " + u.Name)
+                        u.Attributes = u.Attributes And (Not System.IO.FileAttributes.ReadOnly) ' --- remove read only
                         CType(u, System.IO.FileInfo).Delete()
                     Catch ex As Exception
                         Console.WriteLine(">> Error " + ex.Message)

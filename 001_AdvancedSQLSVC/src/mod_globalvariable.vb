@@ -7,7 +7,7 @@ Imports System.Globalization
 
 Module mod_globalvariable
     Declare Function CreateMutex Lib "kernel32" Alias "CreateMutexA" (lpMutexAttributes As SECURITY_ATTRIBUTES, ByVal bInitialOwner As Integer, ByVal lpName As String) As Integer
-    Declare Function CloseHandle Lib "kernel32" (ByVal hObject As Long) As Long
+    Declare Function CloseHandle Lib "kernel32" (ByVal hObject As IntPtr) As Integer
     Public Structure SECURITY_ATTRIBUTES
         Public nLength As Integer
         Public lpSecurityDescriptor As Integer

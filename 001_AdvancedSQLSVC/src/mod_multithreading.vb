@@ -44,7 +44,7 @@ Module mod_multithreading
     ''' </summary>
     Private gl_ListConvertFileStackToDelete As New List(Of cls_ListConvertFileStack)
     ''' <summary>
-    ''' Returns 0 on success and 1 if stopping threw; the error is logged.
+    ''' Returns 0 on success and 1 if stopping threw or failed; the error is logged.
     ''' </summary>
     Public Function sub_ThreadingStop() As Integer
 10:     Dim UPT_Log As New System.Text.StringBuilder
@@ -56,7 +56,7 @@ Module mod_multithreading
             ' Set before any abort so the dispatcher and scan loops leave on their next check. The
             ' dispatcher thread is never aborted here and ends only through this flag.
             gl_bThreadRunTaskStackSTOP = True
-            fkt_ScanRoutineThreadsStop()
+            If fkt_ScanRoutineThreadsStop() = 0 Then Return 1
 
 210:
         Catch ex As Exception
@@ -71,7 +71,7 @@ Module mod_multithreading
     End Function
     ''' <summary>
     ''' Clears the stop flag first, because a previous stop leaves it set and both loops would
-    ''' otherwise exit at once. Then starts the scan loop, empties the file queue and starts the
+    ''' otherwise exit at once. Then empties the file queue, starts the scan loop and starts the
     ''' dispatcher.
     ''' </summary>
     Public Sub sub_ThreadingStart()
@@ -84,13 +84,13 @@ Module mod_multithreading
 
             gl_bThreadRunTaskStackSTOP = False
 
+90:         gl_ListConvertFileStack.Clear()
 
 130:        ThreadsFileScannerStartUps = New System.Threading.Thread(AddressOf sub_ThreadScanRoutineStartUps)
 140:        ThreadsFileScannerStartUps.Priority = ThreadPriority.Normal
 150:        ThreadsFileScannerStartUps.Start()
 
 
-90:         gl_ListConvertFileStack.Clear()
 100:        ThreadRunTaskStack = New System.Threading.Thread(AddressOf Sub_ThreadRunTaskStack)
 110:        ThreadRunTaskStack.Priority = ThreadPriority.Normal
 120:        ThreadRunTaskStack.Start()
@@ -536,16 +536,16 @@ Module mod_multithreading
 
 350:                                dy_ListConvertFileStack = dy_ListConvertFileStackActive.Item(dy_forLoopDateStack)
 
-360:                                Dim dy_boolProcessFile As Boolean = True
+360:                                Dim dy_boolProcessFile As Boolean = False
 
-370:                                If clsFU.FileNotInUse(dy_ListConvertFileStack.sFilename) Then
+370:                                If clsFU.FileNotInUse(dy_ListConvertFileStack.sFilenameAndPath) Then
 380:                                    dy_boolProcessFile = True
 390:
                                     End If
 
 
 400:                                If dy_boolProcessFile Then
-410:                                    gl_iInstanceCounterActive = gl_iInstanceCounterActive + 1
+410:                                    Interlocked.Increment(gl_iInstanceCounterActive)
 420:                                    ThreadsFileConverterActive.Add(New Thread(AddressOf sub_ThreadFileConverterActiveRoutine))
 430:                                    ThreadsFileConverterActive(dy_iThreadFileConverterActiveID).Priority = ThreadPriority.Normal
 440:                                    ThreadsFileConverterActive(dy_iThreadFileConverterActiveID).Start(dy_ListConvertFileStack)
@@ -692,13 +692,17 @@ Module mod_multithreading
 210:        If dy_Result > 0 Then
 220:            dy_ListConvertFileStackItem.iErrorCount += 1
 230:            If dy_ListConvertFileStackItem.iErrorCount > 5 Then
-240:                gl_ListConvertFileStackToDelete.Add(dy_ListConvertFileStackItem)
+240:                SyncLock gl_ListConvertFileStackToDelete
+                        gl_ListConvertFileStackToDelete.Add(dy_ListConvertFileStackItem)
+                    End SyncLock
 260:
                 End If
 270:
             Else
 
-280:            gl_ListConvertFileStackToDelete.Add(dy_ListConvertFileStackItem)
+280:            SyncLock gl_ListConvertFileStackToDelete
+                    gl_ListConvertFileStackToDelete.Add(dy_ListConvertFileStackItem)
+                End SyncLock
 
 
 320:
@@ -719,10 +723,10 @@ Module mod_multithreading
         Thread.Sleep(1000)
         ' Sits after the Try block, so every worker reports finished whatever the outcome. The
         ' dispatcher waits for this count to equal the size of its snapshot.
-        gl_iFileActiveFinishedCount = gl_iFileActiveFinishedCount + 1
+        Interlocked.Increment(gl_iFileActiveFinishedCount)
         ' Frees a slot for the dispatcher, which starts a new thread only while this count is
         ' below gl_iInstanceCounterTotal.
-        gl_iInstanceCounterActive = gl_iInstanceCounterActive - 1
+        Interlocked.Decrement(gl_iInstanceCounterActive)
 
     End Sub
 End Module

@@ -38,6 +38,29 @@ Public Class DispatcherTests
     End Sub
 
     <Fact>
+    Public Sub HoldsBackAFileUntilItsWriterIsDone()
+        WriteIni("[Settings]")
+        Dim sSource As String = NewFolder()
+        IO.File.WriteAllText(sSource & "busy.csv", "1")
+        gl_ListConvertFileStack.Clear()
+        fkt_scanproject(New cls_ListScanRoutineData With {.sProjectName = "PBusy", .sSourcepath = sSource, .sFormatfile = "*.csv"})
+        Dim sLogFile As String = New clsThisApp().AppPath & "/AdvancedSQLV2.log"
+        IO.File.Delete(sLogFile)
+        gl_iInstanceCounterTotal = 1
+        gl_bThreadRunTaskStackSTOP = False
+
+        Dim oDispatcher As New Thread(AddressOf Sub_ThreadRunTaskStack)
+        Using oWriter As New IO.FileStream(sSource & "busy.csv", IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None)
+            oDispatcher.Start()
+            Thread.Sleep(7000)
+            Assert.False(IO.File.Exists(sLogFile))
+        End Using
+        WaitFor(Function() IO.File.Exists(sLogFile) AndAlso IO.File.ReadAllText(sLogFile).Contains(sSource & "busy.csv"), 30)
+        gl_bThreadRunTaskStackSTOP = True
+        Assert.True(oDispatcher.Join(30000))
+    End Sub
+
+    <Fact>
     Public Sub ScanLoopQueuesAndConvertsAndReloadsOnSavetoggle()
         Dim sSource As String = NewFolder()
         IO.File.WriteAllText(sSource & "loop.csv", "1")
