@@ -40,14 +40,15 @@ Public Class ConnectionEditorBase
     ''' is reported as Cancel, and CSB is left as it was.
     ''' </summary>
     Protected Function ShowAdvancedPropertiesDialog(ByRef CSB As DbConnectionStringBuilder) As DialogResult
-        Dim dlg As New AdvancedPropertiesDialog
-        dlg.ConnectionProperties = CSB
-        If dlg.ShowDialog(Me) = DialogResult.OK Then
-            CSB.ConnectionString = dlg.ConnectionProperties.ConnectionString
-            Return DialogResult.OK
-        Else
-            Return DialogResult.Cancel
-        End If
+        Using dlg As New AdvancedPropertiesDialog
+            dlg.ConnectionProperties = CSB
+            If dlg.ShowDialog(Me) = DialogResult.OK Then
+                CSB.ConnectionString = dlg.ConnectionProperties.ConnectionString
+                Return DialogResult.OK
+            Else
+                Return DialogResult.Cancel
+            End If
+        End Using
     End Function
 
     Public Overridable Function TestConnection() As Boolean

@@ -30,6 +30,7 @@ Friend Module ConnectionStringHelper
             NameKey = ClassKey.OpenSubKey(subkeyCLSIDs(nRow), False)
 
             de = SearchKeys(NameKey)
+            NameKey.Close()
 
             ' SearchKeys returns an empty DictionaryEntry when the class is not a provider,
             ' and a Nothing key marks that case.
@@ -40,6 +41,7 @@ Friend Module ConnectionStringHelper
                 dt.Rows.Add(dr)
             End If
         Next
+        ClassKey.Close()
 
         Return dt
 
@@ -59,9 +61,14 @@ Friend Module ConnectionStringHelper
             Dim valueNames As String() = OleDbProviders.GetValueNames
             ' The same value name reads the ProgID subkey, so the ProgID and the display name
             ' come from matching entries.
-            de.Key = key.OpenSubKey("ProgID", False).GetValue(valueNames(0))
+            Dim ProgIDKey As Microsoft.Win32.RegistryKey = key.OpenSubKey("ProgID", False)
+            ' A class without a ProgID subkey is passed over.
+            If ProgIDKey Is Nothing Then Return de
+            de.Key = ProgIDKey.GetValue(valueNames(0))
+            ProgIDKey.Close()
             valueNames = OleDbProviders.GetValueNames
             de.Value = OleDbProviders.GetValue(valueNames(0))
+            OleDbProviders.Close()
             Return de
         End If
 
@@ -81,6 +88,7 @@ Friend Module ConnectionStringHelper
             dr.Item("DriverName") = sKey
             dt.Rows.Add(dr)
         Next
+        Regkey.Close()
         Return dt
     End Function
 
@@ -94,15 +102,19 @@ Friend Module ConnectionStringHelper
 
         Dim RegKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\ODBC\ODBC.INI\ODBC Data Sources")
 
-        For Each sKey As String In RegKey.GetValueNames
-            Dim dr As DataRow
-            dr = dt.NewRow
-            dr.Item("Name") = sKey
-            ' The value data holds the driver name of the data source.
-            dr.Item("Driver") = RegKey.GetValue(sKey).ToString
-            dr.Item("Type") = "User DSN"
-            dt.Rows.Add(dr)
-        Next
+        ' A user without user data sources has no such key.
+        If RegKey IsNot Nothing Then
+            For Each sKey As String In RegKey.GetValueNames
+                Dim dr As DataRow
+                dr = dt.NewRow
+                dr.Item("Name") = sKey
+                ' The value data holds the driver name of the data source.
+                dr.Item("Driver") = RegKey.GetValue(sKey).ToString
+                dr.Item("Type") = "User DSN"
+                dt.Rows.Add(dr)
+            Next
+            RegKey.Close()
+        End If
 
         RegKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\ODBC\ODBC.INI\ODBC Data Sources")
 
@@ -114,6 +126,7 @@ Friend Module ConnectionStringHelper
             dr.Item("Type") = "System DSN"
             dt.Rows.Add(dr)
         Next
+        RegKey.Close()
 
         Return dt
 
@@ -151,7 +164,7 @@ Friend Module ConnectionStringHelper
         End Function
 
         <Runtime.InteropServices.DllImport("odbc32.dll", CharSet:=Runtime.InteropServices.CharSet.Ansi, ExactSpelling:=True, SetLastError:=True)> _
-        Public Shared Function SQLDisconnect(ByVal connectionHandle As Integer) As Short
+        Public Shared Function SQLDisconnect(ByVal connectionHandle As IntPtr) As Short
         End Function
 
         <Runtime.InteropServices.DllImport("odbc32.dll", CharSet:=Runtime.InteropServices.CharSet.Ansi, ExactSpelling:=True, SetLastError:=True)> _
@@ -210,13 +223,13 @@ Friend Module ConnectionStringHelper
             ' Handles are released in reverse order of allocation: disconnect, free the
             ' connection, then free the environment.
             Try
-                If Not hDbc.ToInt32 = 0 Then SQLDisconnect(hDbc)
-                If Not hDbc.ToInt32 = 0 Then
+                If hDbc <> IntPtr.Zero Then SQLDisconnect(hDbc)
+                If hDbc <> IntPtr.Zero Then
                     SQLFreeConnect(hDbc)
                     hDbc = IntPtr.Zero
                 End If
 
-                If Not hEnv.ToInt32 = 0 Then
+                If hEnv <> IntPtr.Zero Then
                     SQLFreeEnv(hEnv)
                     hEnv = IntPtr.Zero
                 End If

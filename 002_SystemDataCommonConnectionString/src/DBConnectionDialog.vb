@@ -25,6 +25,8 @@ Public Class DBConnectionDialog
             dlg.UsePreferedsize = UsePreferedsize
             Dim Result As DialogResult = dlg.ShowDialog(owner)
             If Result = DialogResult.OK Then ConnectionString = dlg.ConnectionString
+            ' Taken off the form, so that disposing the form leaves the custom editor for the next call.
+            If CustomConnectionEditor IsNot Nothing Then CustomConnectionEditor.Parent = Nothing
             Return Result
         End Using
     End Function

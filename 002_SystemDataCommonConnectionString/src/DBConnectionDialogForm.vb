@@ -85,7 +85,7 @@ Friend Class DBConnectionDialogForm
         pic_DatabaseStatusOK.Visible = False
         pic_DatabaseStatusFault.Visible = False
 
-        If _CurrentEditor.TestConnection Then
+        If _CurrentEditor IsNot Nothing AndAlso _CurrentEditor.TestConnection Then
             pic_DatabaseStatusOK.Visible = True
         Else
             pic_DatabaseStatusFault.Visible = True
@@ -93,7 +93,7 @@ Friend Class DBConnectionDialogForm
     End Sub
 
     Private Sub PropertiesButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PropertiesButton.Click
-        _CurrentEditor.ShowAdvancedProperties()
+        If _CurrentEditor IsNot Nothing Then _CurrentEditor.ShowAdvancedProperties()
     End Sub
 
 #End Region
@@ -110,10 +110,11 @@ Friend Class DBConnectionDialogForm
 
     Private Sub UpdateCurrentFrame()
 
-        ' The old editor is disposed here, even when it came from CustomConnectionEditor.
+        ' The old editor is disposed here, unless it is still the CustomConnectionEditor, which is
+        ' shown again when Custom is chosen again.
         If _CurrentEditor IsNot Nothing Then
             BodyPanel.Controls.Remove(_CurrentEditor)
-            _CurrentEditor.Dispose()
+            If _CurrentEditor IsNot _CustomConnectionEditor Then _CurrentEditor.Dispose()
             _CurrentEditor = Nothing
         End If
 
@@ -178,8 +179,10 @@ Friend Class DBConnectionDialogForm
         Dim G As Graphics = e.Graphics
         G.SmoothingMode = SmoothingMode.HighQuality
         ' Black at 10,10 under white at 9,9 gives a one-pixel drop shadow.
-        G.DrawString(_DialogTitle, New Font("Trebuchet MS", 12, FontStyle.Bold), Brushes.Black, 10, 10)
-        G.DrawString(_DialogTitle, New Font("Trebuchet MS", 12, FontStyle.Bold), Brushes.White, 9, 9)
+        Using TitleFont As New Font("Trebuchet MS", 12, FontStyle.Bold)
+            G.DrawString(_DialogTitle, TitleFont, Brushes.Black, 10, 10)
+            G.DrawString(_DialogTitle, TitleFont, Brushes.White, 9, 9)
+        End Using
         G = Nothing
 
     End Sub

@@ -45,6 +45,7 @@ Public Class MSAccessConnectionEditor
             Return False
         Finally
             Me.Cursor = Cursors.Default
+            Cnn.Dispose()
         End Try
     End Function
 

@@ -52,6 +52,7 @@ Public Class MSSQLConnectionEditor
             Return False
         Finally
             Me.Cursor = Cursors.Default
+            Cnn.Dispose()
         End Try
     End Function
 
@@ -64,6 +65,7 @@ Public Class MSSQLConnectionEditor
             _csb.ConnectionString = AdvDlg.ConnectionProperties.ConnectionString
             UpdateControls()
         End If
+        AdvDlg.Dispose()
     End Sub
 
     Private Sub EnableControls(ByVal State As Boolean)

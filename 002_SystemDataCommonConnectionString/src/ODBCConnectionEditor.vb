@@ -52,6 +52,7 @@ Public Class ODBCConnectionEditor
 		Finally
 			' Resetting here keeps a failed test from leaving the wait cursor on.
 			Me.Cursor = Cursors.Default
+			cn.Dispose()
 		End Try
 	End Function
 
@@ -65,6 +66,7 @@ Public Class ODBCConnectionEditor
 			_csb.ConnectionString = dlg.ConnectionProperties.ConnectionString
 			UpdateControls()
 		End If
+		dlg.Dispose()
 	End Sub
 #End Region
 
@@ -108,6 +110,10 @@ Public Class ODBCConnectionEditor
 				' The string keeps the driver in braces but the list holds bare names, e.g. "{SQL
 				' Server}" becomes "SQL Server".
 				DriversCombo.SelectedValue = UnEmbracket(.Driver)
+				CnnStrTextBox.Text = PrettyFormat(_csb.ConnectionString)
+			ElseIf MainTabControl.SelectedIndex = 0 Then
+				CnnStrDSNTextBox.Text = PrettyFormat(_csb.ConnectionString)
+			Else
 				CnnStrTextBox.Text = PrettyFormat(_csb.ConnectionString)
 			End If
 		End With
@@ -221,8 +227,9 @@ Public Class ODBCConnectionEditor
 	End Function
 
 	Private Function PrettyFormat(ByVal sConnectionString As String)
-		' "DSN=a;UID=b" becomes "DSN=a;" plus a line break, then "UID=b".
-		Return sConnectionString.Replace(";", ";" & vbCrLf)
+		' "DSN=a;UID=b" becomes "DSN=a;" plus a line break, then "UID=b". A braced value such as
+		' "PWD={a;b}" is kept whole.
+		Return System.Text.RegularExpressions.Regex.Replace(sConnectionString, "=\{(?:[^}]|\}\})*\}|;", Function(m) If(m.Value = ";", ";" & vbCrLf, m.Value))
 	End Function
 
 	Private Sub RefreshDSNButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RefreshDSNButton.Click

@@ -62,6 +62,7 @@ Public Class OleDBConnectionEditor
         Finally
             ' The cursor is restored on both success and failure.
             Me.Cursor = Cursors.Default
+            cnn.Dispose()
         End Try
     End Function
 
@@ -76,39 +77,38 @@ Public Class OleDBConnectionEditor
             _csb.ConnectionString = dlg.ConnectionProperties.ConnectionString
             UpdateControls()
         End If
+        dlg.Dispose()
 
     End Sub
 
     'ControlsToCSB
     Private Sub UpdateCSB()
-        Dim TempStr As String = ""
-
         ' The builder is rebuilt only from the tab that is currently selected. Edits on the other
         ' tab are not read.
         If MainOleDBTab.SelectedIndex = 0 Then
+            ' Each value goes through the builder, which quotes it where needed.
             _csb = New System.Data.OleDb.OleDbConnectionStringBuilder()
-            TempStr = "Provider = " & OleDbProvidersCombo.SelectedValue & ";"
-            TempStr = TempStr & "Data Source = " & DataSourceTextBox.Text & ";"
+            _csb("Provider") = CStr(OleDbProvidersCombo.SelectedValue)
+            _csb("Data Source") = DataSourceTextBox.Text
             If HasLocation Then
-                TempStr = TempStr & "Location = " & LocationTextBox.Text & ";"
+                _csb("Location") = LocationTextBox.Text
             End If
             If HasIntegratedSec Then
                 ' Provider authentication writes an empty Integrated Security value.
-                TempStr += "Integrated Security = " & IIf(WindowsSecRadioButton.Checked, "SSPI", "") & ";"
+                _csb("Integrated Security") = IIf(WindowsSecRadioButton.Checked, "SSPI", "")
             End If
             ' A disabled user box means Windows authentication is chosen, so the user and password
             ' are left out of the string.
             If HasUserAndPassword AndAlso UserNameTextBox.Enabled Then
-                TempStr = TempStr & "User ID = " & UserNameTextBox.Text & ";"
-                TempStr = TempStr & "Password = " & PasswordTextBox.Text & ";"
+                _csb("User ID") = UserNameTextBox.Text
+                _csb("Password") = PasswordTextBox.Text
             End If
             If HasPersistSecInfo Then
-                TempStr += "Persist security Info=true;"
+                _csb("Persist Security Info") = True
             End If
             If HasInitialCatalog Then
-                TempStr = TempStr & "Initial Catalog = " & InitialCatalogTextBox.Text & ";"
+                _csb("Initial Catalog") = InitialCatalogTextBox.Text
             End If
-            _csb.ConnectionString = TempStr
         Else
             _csb = New System.Data.OleDb.OleDbConnectionStringBuilder
             _csb.ConnectionString = CnnStrTextBox.Text
@@ -150,8 +150,8 @@ Public Class OleDBConnectionEditor
 
     Private Function PrettyFormat(ByVal sConnectionString As String)
         ' A line break follows every semicolon. For example, "a=1;b=2" becomes "a=1;" and "b=2" on
-        ' separate lines.
-        Return sConnectionString.Replace(";", ";" + vbCrLf)
+        ' separate lines. A quoted value such as Password="a;b" is kept whole.
+        Return System.Text.RegularExpressions.Regex.Replace(sConnectionString, "=(""(?:[^""]|"""")*""|'(?:[^']|'')*')|;", Function(m) If(m.Value = ";", ";" + vbCrLf, m.Value))
     End Function
 
     Private Sub OleDBProvidersCombo_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles OleDbProvidersCombo.SelectedIndexChanged
@@ -214,7 +214,7 @@ Public Class OleDBConnectionEditor
             IntegratedSecurityPanel.Visible = True
             HasIntegratedSec = True
         End If
-        HasPersistSecInfo = HasProperty(TempCSB, "Persists Security Info")
+        HasPersistSecInfo = HasProperty(TempCSB, "Persist Security Info")
 
     End Sub
 

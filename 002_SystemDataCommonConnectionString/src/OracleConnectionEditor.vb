@@ -44,6 +44,7 @@ Public Class OracleConnectionEditor
             Return False
         Finally
             Me.Cursor = Cursors.Default
+            Cnn.Dispose()
         End Try
     End Function
 

@@ -22,6 +22,39 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub CustomEditorSurvivesASwitchOfTypeAndASecondShow()
+        Dim oCustom As New OracleConnectionEditor
+        Dim oDialog As New DBConnectionDialog With {.ConnectionType = ConnectionType.Custom, .CustomConnectionEditor = oCustom}
+        Dim bDisposed As Boolean = True
+        ShowDialog(oDialog, Sub(f, e)
+                                f.ConnectionType = ConnectionType.ODBC
+                                f.ConnectionType = ConnectionType.Custom
+                                bDisposed = oCustom.IsDisposed
+                                f.OK_Button.PerformClick()
+                            End Sub)
+        Assert.False(bDisposed)
+        Dim oShown As ConnectionEditorBase = Nothing
+        Assert.Equal(DialogResult.OK, ShowDialog(oDialog, Sub(f, e)
+                                                              oShown = e
+                                                              f.OK_Button.PerformClick()
+                                                          End Sub))
+        Assert.Same(oCustom, oShown)
+    End Sub
+
+    <Fact>
+    Public Sub CustomTypeWithoutAnEditorFailsItsTest()
+        Dim bRed As Boolean
+        ShowDialog(New DBConnectionDialog With {.ConnectionType = ConnectionType.Custom},
+                   Sub(f, e)
+                       f.PropertiesButton.PerformClick()
+                       f.TestConnectionButton.PerformClick()
+                       bRed = f.pic_DatabaseStatusFault.Visible AndAlso Not f.pic_DatabaseStatusOK.Visible
+                       f.Cancel_Button.PerformClick()
+                   End Sub)
+        Assert.True(bRed)
+    End Sub
+
+    <Fact>
     Public Sub TitleComesFromTheCallerOrTheEditorAndSizeFromTheEditor()
         Dim sTitle As String = "", oSize As Drawing.Size
         ShowDialog(New DBConnectionDialog With {.ConnectionType = ConnectionType.Oracle, .DialogTitle = "Pick a database"},

@@ -46,6 +46,32 @@ Public Class OdbcEditorTests
     End Sub
 
     <Fact>
+    Public Sub PasswordWithASemicolonComesBackUnchanged()
+        Dim oDialog As New DBConnectionDialog With {.ConnectionType = ConnectionType.ODBC, .ConnectionString = "Dsn=" & sDsn & ";UID=" & sUser & ";PWD={a;b}"}
+        Assert.Equal(DialogResult.OK, ShowDialog(oDialog, Sub(f, e) f.OK_Button.PerformClick()))
+        Dim oResult As New Odbc.OdbcConnectionStringBuilder(oDialog.ConnectionString)
+        Dim oPassed As New Odbc.OdbcConnectionStringBuilder("PWD={a;b}")
+        Assert.Equal(oPassed("PWD"), oResult("PWD"))
+    End Sub
+
+    <Fact>
+    Public Sub ListsTheSystemDsnWhenTheUserHasNoDataSources()
+        Dim sUserKey As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), ".mono/registry/CurrentUser/software/odbc/odbc.ini/odbc data sources")
+        Dim aDsns As String() = {}
+        IO.Directory.Move(sUserKey, sUserKey & ".away")
+        Try
+            ShowDialog(New DBConnectionDialog With {.ConnectionType = ConnectionType.ODBC},
+                       Sub(f, e)
+                           aDsns = CType(e, ODBCConnectionEditor).DSNCombo.Items.Cast(Of DataRowView).Select(Function(r) r("Name").ToString).ToArray
+                           f.Cancel_Button.PerformClick()
+                       End Sub)
+        Finally
+            IO.Directory.Move(sUserKey & ".away", sUserKey)
+        End Try
+        Assert.Contains(sDsn, aDsns)
+    End Sub
+
+    <Fact>
     Public Sub DsnLessTabConnectsWithAPickedDriver()
         Dim sDriverText As String = ""
         Dim bGreen As Boolean
