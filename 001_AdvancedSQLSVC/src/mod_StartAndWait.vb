@@ -1,8 +1,8 @@
 Module mod_StartAndWait
 
     ''' <summary>
-    ''' Every call shares this one Process. Settings made by an earlier call, such as
-    ''' UseShellExecute, stay in place for later calls.
+    ''' Not used by fkt_startandwait: converter threads call it at the same time, so each call
+    ''' starts its program with a Process of its own.
     ''' </summary>
     Public dy_oExterneAnwendung As New Process
     ''' <summary>
@@ -11,6 +11,7 @@ Module mod_StartAndWait
     ''' </summary>
     Public Function fkt_startandwait(sFilename As String, Optional sArguments As String = "", Optional iWaitforExitMSec As Integer = 0) As Integer
         Dim s As New System.Text.StringBuilder
+        Dim dy_oExterneAnwendung As New Process
         Dim iERR As Integer = 10
         iERR = 20 : s.Append("mod_StartAndWait.fkt_startandwait").AppendLine
         iERR = 30 : s.Append(sFilename).AppendLine
@@ -84,7 +85,7 @@ Module mod_StartAndWait
             iERR = 380 : fkt_startandwait = 1
             iERR = 390
         End Try
-        iERR = 400
+        iERR = 400 : dy_oExterneAnwendung.Dispose()
     End Function
 
 
