@@ -1,16 +1,12 @@
 Module mod_StartAndWait
 
     ''' <summary>
-    ''' Not used by fkt_startandwait: converter threads call it at the same time, so each call
-    ''' starts its program with a Process of its own.
-    ''' </summary>
-    Public dy_oExterneAnwendung As New Process
-    ''' <summary>
     ''' Returns the exit code if the program ends within iWaitforExitMSec. Returns 1 on timeout or
     ''' on an exception. With the default of 0 it does not wait and returns 0.
     ''' </summary>
     Public Function fkt_startandwait(sFilename As String, Optional sArguments As String = "", Optional iWaitforExitMSec As Integer = 0) As Integer
         Dim s As New System.Text.StringBuilder
+        ' Converter threads call this at the same time, so each call has a Process of its own.
         Dim dy_oExterneAnwendung As New Process
         Dim iERR As Integer = 10
         iERR = 20 : s.Append("mod_StartAndWait.fkt_startandwait").AppendLine

@@ -62,10 +62,11 @@ Friend Module ConnectionStringHelper
             ' The same value name reads the ProgID subkey, so the ProgID and the display name
             ' come from matching entries.
             Dim ProgIDKey As Microsoft.Win32.RegistryKey = key.OpenSubKey("ProgID", False)
-            ' A class without a ProgID subkey is passed over.
-            If ProgIDKey Is Nothing Then Return de
-            de.Key = ProgIDKey.GetValue(valueNames(0))
-            ProgIDKey.Close()
+            ' A class without a ProgID subkey keeps a Nothing key and is passed over.
+            If ProgIDKey IsNot Nothing Then
+                de.Key = ProgIDKey.GetValue(valueNames(0))
+                ProgIDKey.Close()
+            End If
             valueNames = OleDbProviders.GetValueNames
             de.Value = OleDbProviders.GetValue(valueNames(0))
             OleDbProviders.Close()
