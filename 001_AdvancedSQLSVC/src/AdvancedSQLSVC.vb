@@ -76,7 +76,7 @@ Public Class AdvancedSQLSVC
             ' --- Beenden aller Instanz Klassen
             ' A start still waiting on its timer is called off; OnStart makes a new timer.
             iERR = 35 : If tm_StartRedundance IsNot Nothing Then tm_StartRedundance.Stop()
-            iERR = 40 : sub_ThreadingStop()
+            iERR = 40 : fkt_ThreadingStop()
 
             iERR = 50
         Catch ex As Exception

@@ -9,7 +9,7 @@ Module mod_multithreading
 
 
     ''' <summary>
-    ''' Stop flag. It is set by sub_ThreadingStop and cleared by sub_ThreadingStart. The scan loop
+    ''' Stop flag. It is set by fkt_ThreadingStop and cleared by sub_ThreadingStart. The scan loop
     ''' checks it after each project, and the dispatcher checks it before each start attempt and
     ''' after each pass.
     ''' </summary>
@@ -46,10 +46,10 @@ Module mod_multithreading
     ''' <summary>
     ''' Returns 0 on success and 1 if stopping threw or failed; the error is logged.
     ''' </summary>
-    Public Function sub_ThreadingStop() As Integer
+    Public Function fkt_ThreadingStop() As Integer
 10:     Dim UPT_Log As New System.Text.StringBuilder
 
-20:     UPT_Log.Append("mod_multithreading.sub_ThreadingStop").AppendLine()
+20:     UPT_Log.Append("mod_multithreading.fkt_ThreadingStop").AppendLine()
 30:     Try
 
 
@@ -459,7 +459,7 @@ Module mod_multithreading
     Public Sub Sub_ThreadRunTaskStack()
         ' Holds the last logged error number, starting at 0. The same error raised again on each
         ' 30-second restart is therefore written to the event log only once in a row.
-        Dim dy_sErrorLong As Integer
+        Dim dy_iLastErrorNumber As Integer
 10:     Dim UPT_Log As New System.Text.StringBuilder
 20:     Dim UPT_LogLocal As New System.Text.StringBuilder
         Dim dy_iCount As Integer
@@ -492,7 +492,7 @@ Module mod_multithreading
                     ' Index into the snapshot of the next item to start. It advances only when a
                     ' thread is started, so an item held back by the slot limit is retried on the
                     ' next 2-second tick.
-                    Dim dy_forLoopDateStack As Integer = 0
+                    Dim dy_iSnapshotIndex As Integer = 0
 130:                Dim i As Integer = 0
 
 
@@ -504,7 +504,7 @@ Module mod_multithreading
 
 160:                    Dim dy_ListConvertFileStackActive As New List(Of cls_ListConvertFileStack)(gl_ListConvertFileStack)
 
-170:                    dy_forLoopDateStack = 0
+170:                    dy_iSnapshotIndex = 0
 
 
 
@@ -530,11 +530,11 @@ Module mod_multithreading
 310:                                Exit Do
                                 End If
 
-330:                            If (gl_iInstanceCounterActive < gl_iInstanceCounterTotal) And (dy_forLoopDateStack <= (dy_ListConvertFileStackActive.Count - 1)) Then
+330:                            If (gl_iInstanceCounterActive < gl_iInstanceCounterTotal) And (dy_iSnapshotIndex <= (dy_ListConvertFileStackActive.Count - 1)) Then
 
 340:                                dy_ListConvertFileStack = New cls_ListConvertFileStack
 
-350:                                dy_ListConvertFileStack = dy_ListConvertFileStackActive.Item(dy_forLoopDateStack)
+350:                                dy_ListConvertFileStack = dy_ListConvertFileStackActive.Item(dy_iSnapshotIndex)
 
 360:                                Dim dy_boolProcessFile As Boolean = False
 
@@ -549,9 +549,9 @@ Module mod_multithreading
 420:                                    ThreadsFileConverterActive.Add(New Thread(AddressOf sub_ThreadFileConverterActiveRoutine))
 430:                                    ThreadsFileConverterActive(dy_iThreadFileConverterActiveID).Priority = ThreadPriority.Normal
 440:                                    ThreadsFileConverterActive(dy_iThreadFileConverterActiveID).Start(dy_ListConvertFileStack)
-450:                                    dy_ListConvertFileStackActive(dy_forLoopDateStack).iThreadID = dy_iThreadFileConverterActiveID
+450:                                    dy_ListConvertFileStackActive(dy_iSnapshotIndex).iThreadID = dy_iThreadFileConverterActiveID
 460:                                    dy_iThreadFileConverterActiveID = dy_iThreadFileConverterActiveID + 1
-470:                                    dy_forLoopDateStack = dy_forLoopDateStack + 1
+470:                                    dy_iSnapshotIndex = dy_iSnapshotIndex + 1
 480:
                                     End If
 
@@ -604,7 +604,7 @@ Module mod_multithreading
 700:
                         Next
 710:                    ThreadsFileConverterActive.Clear()
-720:                    dy_forLoopDateStack = 0
+720:                    dy_iSnapshotIndex = 0
 730:                    dy_iThreadFileConverterActiveID = 0
 740:                    gl_iInstanceCounterActive = 0
 750:                    gl_iFileActiveFinishedCount = 0
@@ -643,12 +643,12 @@ Module mod_multithreading
 920:                    Exit Do
                 End Select
 
-940:            If Err.Number <> dy_sErrorLong Then
+940:            If Err.Number <> dy_iLastErrorNumber Then
 950:                UPT_Log.Append("Error number: " & CStr(Err.Number)).AppendLine()
 960:                UPT_Log.Append("Error line: " & CStr(Err.Erl)).AppendLine()
 970:                UPT_Log.Append(ex.ToString()).AppendLine()
 980:                clsLog.Eventlog(UPT_Log, cls_LogEvents.EventFunction.Events0Main, EventLogEntryType.Error, True)
-990:                dy_sErrorLong = Err.Number
+990:                dy_iLastErrorNumber = Err.Number
 1000:
                 End If
 

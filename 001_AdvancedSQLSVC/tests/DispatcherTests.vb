@@ -78,7 +78,7 @@ Public Class DispatcherTests
         clsFU.INIWrite(gl_sIniFile, "P2", "ProjectActive", "1")
         clsFU.INIWrite(gl_sIniFile, "Settings", "savetogglesvc", "1")
         WaitFor(Function() gl_ListScanRoutineData.Count = 2, 60)
-        Assert.Equal(0, sub_ThreadingStop())
+        Assert.Equal(0, fkt_ThreadingStop())
 
         Assert.Equal("0", clsFU.INIRead(gl_sIniFile, "Settings", "savetogglesvc"))
         Assert.True(ThreadsFileScannerStartUps.Join(10000))
