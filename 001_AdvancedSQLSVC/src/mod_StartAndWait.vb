@@ -58,7 +58,7 @@ Module mod_StartAndWait
                         Dim sFilenameonly As String = clsFU.GetFileNameOnly(sFilename, True)
                         ' wmic deletes every process with this file name, not only the one started
                         ' here. Backslashes and quotes are escaped for the WQL string literal.
-                        iERR = 260 : sargs = "process where name='" & Replace(Replace(sFilenameonly, "\", "\\"), "'", "\'") & "" & "' delete"
+                        iERR = 260 : sargs = "process where name='" & Replace(Replace(sFilenameonly, "\", "\\"), "'", "\'") & "' delete"
 
                         iERR = 270 : z.StartInfo.FileName = sexe
                         iERR = 280 : z.StartInfo.Arguments = sargs

@@ -119,7 +119,7 @@ Module mod_function
         ' Keeps the text before the first dot, e.g. "AdvancedSQLSVC.exe" gives "AdvancedSQLSVC".
         ' An empty name still gives one empty element, so sData(0) does not fail.
         Dim sData() As String = Split(gl_sExeName, ".")
-        clsLog.ApplicationName = CStr(sData(0))
+        clsLog.ApplicationName = sData(0)
         clsLog.EventlogRateBit = gl_sEventlogRate
         ' The function returns whatever fkt_ReadIniSettings returns.
         fkt_MainRead = mod_function_ini.fkt_ReadIniSettings(True)
@@ -142,8 +142,8 @@ Module mod_function
 70:         gl_sPrgName = "AdvancedSQLV2"
 80:         gl_sExeVersion = ExeFileVersion.ExeVersion
 90:         gl_sLocalPCName = ExeFileVersion.LocalPCName
-100:        gl_sPathAllUserApplication = CStr(System.Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData))
-110:        gl_sPathAllUserApplication = gl_sPathAllUserApplication.ToString & "\" & gl_sPrgName & "\"
+100:        gl_sPathAllUserApplication = System.Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData)
+110:        gl_sPathAllUserApplication = gl_sPathAllUserApplication & "\" & gl_sPrgName & "\"
 120:        If (Not System.IO.Directory.Exists(gl_sPathAllUserApplication)) Then
 130:            System.IO.Directory.CreateDirectory(gl_sPathAllUserApplication)
 140:
@@ -312,30 +312,30 @@ Module mod_function
 80:         Dim iZaehler As Integer
             For iZaehler = 0 To UBound(cmdArgs)
 90:             Select Case True
-                    Case Mid(CStr(Trim(cmdArgs(iZaehler).ToUpper)), 1, 18) = "/STARTSFROMSERVICE"
+                    Case Mid(Trim(cmdArgs(iZaehler).ToUpper), 1, 18) = "/STARTSFROMSERVICE"
                         gl_bCommandStartsFromService = True
 100:
-                    Case Mid(CStr(Trim(cmdArgs(iZaehler).ToUpper)), 1, 6) = "/DEBUG"
+                    Case Mid(Trim(cmdArgs(iZaehler).ToUpper), 1, 6) = "/DEBUG"
                         gl_bCommandDebug = True
 110:
-                    Case Mid(CStr(Trim(cmdArgs(iZaehler).ToUpper)), 1, 14) = "/CONFIGURATION"
+                    Case Mid(Trim(cmdArgs(iZaehler).ToUpper), 1, 14) = "/CONFIGURATION"
                         gl_bCommandConfig = True
 120:
-                    Case Mid(CStr(Trim(cmdArgs(iZaehler).ToUpper)), 1, 9) = "/NOSPLASH"
+                    Case Mid(Trim(cmdArgs(iZaehler).ToUpper), 1, 9) = "/NOSPLASH"
                         gl_bCommandNoSplash = True
 130:
                     ' Takes the trimmed text after the colon, e.g. "/Source: a.dat" gives "a.dat".
                     ' Mid is 1-based, so position 9 is the first character after "/SOURCE:".
-                    Case Mid(CStr(Trim(cmdArgs(iZaehler).ToUpper)), 1, 8) = "/SOURCE:"
+                    Case Mid(Trim(cmdArgs(iZaehler).ToUpper), 1, 8) = "/SOURCE:"
                         gl_sCommandSourceFile = Trim(Mid(cmdArgs(iZaehler), 9))
 140:
-                    Case Mid(CStr(Trim(cmdArgs(iZaehler).ToUpper)), 1, 8) = "/TARGET:"
+                    Case Mid(Trim(cmdArgs(iZaehler).ToUpper), 1, 8) = "/TARGET:"
                         gl_sCommandTargetFile = Trim(Mid(cmdArgs(iZaehler), 9))
 150:
-                    Case Mid(CStr(Trim(cmdArgs(iZaehler).ToUpper)), 1, 11) = "/SUBFOLDER:"
+                    Case Mid(Trim(cmdArgs(iZaehler).ToUpper), 1, 11) = "/SUBFOLDER:"
                         gl_sCommandSubfolder = Trim(Mid(cmdArgs(iZaehler), 12))
 160:
-                    Case Mid(CStr(Trim(cmdArgs(iZaehler).ToUpper)), 1, 9) = "/PROJECT:"
+                    Case Mid(Trim(cmdArgs(iZaehler).ToUpper), 1, 9) = "/PROJECT:"
                         gl_sCommandProject = Trim(Mid(cmdArgs(iZaehler), 10))
 170:
                     ' A bare argument counts only when it names an existing file. Anything else is

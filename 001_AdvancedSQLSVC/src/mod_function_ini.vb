@@ -15,7 +15,7 @@ Module mod_function_ini
         sbError.Append("bInit:" & bInit.ToString).AppendLine()
 10:
         Try
-20:         Dim objNGSRegistry As New cls_NGSRegistry
+20:
 30:         Dim objFileUtilities As New cls_FileUtilities
 40:
 60:         fkt_SerialRead()
@@ -88,7 +88,7 @@ Module mod_function_ini
 
 700:                clsFU.INIWrite(gl_sIniFile, sProjectName, "savetogglesvc", "0")
 660:
-                    sbError.Append(" >" & sProjectName.ToString & "<" & vbNewLine).AppendLine()
+                    sbError.Append(" >" & sProjectName & "<" & vbNewLine).AppendLine()
                     clsLog.Eventlog(sbError, cls_LogEvents.EventFunction.Events0Main, EventLogEntryType.Information, True)
 
                     ' A deactivated project has its scanner thread stopped. While that thread is

@@ -327,7 +327,7 @@ Module mod_globalvariable
     ''' Passed as a string to clsLog.EventlogRateBit in fkt_MainRead, which sets it before the ini
     ''' file is read.
     ''' </summary>
-    Public gl_sEventlogRate As String = CStr(0)
+    Public gl_sEventlogRate As String = "0"
     Public gl_ListConvertFileStack As New List(Of cls_ListConvertFileStack)
     Public gl_iScanRoutineCounter As Integer = 5
     Public gl_ListScanRoutineActiveRunningCounter As New List(Of cls_ListScanRoutineData)

@@ -76,7 +76,6 @@ Module mod_multithreading
     ''' </summary>
     Public Sub sub_ThreadingStart()
 10:     Dim UPT_Log As New System.Text.StringBuilder
-20:     Dim UPT_LogLocal As New System.Text.StringBuilder
 
 40:     UPT_Log.Append("mod_multithreading.sub_ThreadingStart").AppendLine()
 
@@ -152,7 +151,6 @@ Module mod_multithreading
 20:     Dim UPT_LogLocal As New System.Text.StringBuilder
         Dim i As Integer
         Dim dy_sSetSaveSettings As String
-        Dim dy_ItemScanRoutineData As cls_ListScanRoutineData
         Dim dy_boolCheckWhile As Boolean
 
 30:     UPT_Log.Append("mod_multithreading.sub_ThreadScanRoutineStartUps").AppendLine()
@@ -330,8 +328,6 @@ Module mod_multithreading
 
 10:     Dim UPT_Log As New System.Text.StringBuilder
 20:     Dim UPT_LogLocal As New System.Text.StringBuilder
-        Dim i As Integer
-        Dim dy_sPostAction As String
 
 30:     UPT_Log.Append("mod_multithreading.sub_ThreadScanRoutine").AppendLine()
 40:     UPT_Log.Append(dy_ItemScanRoutineData.sProjectName).AppendLine()
@@ -493,7 +489,7 @@ Module mod_multithreading
                     ' thread is started, so an item held back by the slot limit is retried on the
                     ' next 2-second tick.
                     Dim dy_iSnapshotIndex As Integer = 0
-130:                Dim i As Integer = 0
+130:
 
 
 140:                If gl_ListConvertFileStack.Count > 0 Then
@@ -532,7 +528,7 @@ Module mod_multithreading
 
 330:                            If (gl_iInstanceCounterActive < gl_iInstanceCounterTotal) And (dy_iSnapshotIndex <= (dy_ListConvertFileStackActive.Count - 1)) Then
 
-340:                                dy_ListConvertFileStack = New cls_ListConvertFileStack
+340:
 
 350:                                dy_ListConvertFileStack = dy_ListConvertFileStackActive.Item(dy_iSnapshotIndex)
 

@@ -53,10 +53,9 @@ Module mod_scanroutine
             '###
             '###
             Dim dy_sProjectList As String
-            Dim dy_sTimehelper As Object
+            Dim dy_sTimehelper As String
             Dim dy_sStartApplNew As String
             Dim dy_ListScanRoutineDataItemOld As List(Of cls_ListScanRoutineData)
-            Dim dy_sTime As Date
             dy_sStartApplNew = ""
             dy_iERLStatus = 160
             If clsFU.FileExists(gl_sIniFile) Then
@@ -96,9 +95,8 @@ Module mod_scanroutine
                         dy_iERLStatus = 310
                     Else
                         dy_iERLStatus = 320
-                        dy_sTime = Now()
                         dy_iERLStatus = 330
-                        dy_sTimehelper = dy_sTime.ToString("yyyyMMddHH")
+                        dy_sTimehelper = Now.ToString("yyyyMMddHH")
                         dy_iERLStatus = 340
                         'nur einmal pro Stunde Speichern
                         If gl_sLastErrorEventlogMessage <> dy_sTimehelper Then
@@ -202,7 +200,7 @@ Module mod_scanroutine
                         ' in the Projects section only selects candidates.
                         If clsFU.INIRead(gl_sIniFile, dy_sProjectList, "ProjectActive", "") = "1" Then
                             dy_iERLStatus = 700
-                            dy_ListScanRoutineDataItem.sProjectName = dy_sProjectList.ToString
+                            dy_ListScanRoutineDataItem.sProjectName = dy_sProjectList
                             dy_iERLStatus = 710
                             dy_ListScanRoutineDataItem.bProjectActive = Convert.ToBoolean(Convert.ToInt32(clsFU.INIRead(gl_sIniFile, dy_sProjectList, "ProjectActive", "")))
                             dy_iERLStatus = 720
@@ -230,7 +228,7 @@ Module mod_scanroutine
                             'Eintrag in lsittevariable
                             gl_ListScanRoutineData.Add(dy_ListScanRoutineDataItem)
                             dy_iERLStatus = 820
-                            dy_sStartApplNew &= " >" & dy_sProjectList.ToString() & "<" & vbNewLine
+                            dy_sStartApplNew &= " >" & dy_sProjectList & "<" & vbNewLine
                             dy_iERLStatus = 830
                             dy_sbEvent.Append("------------------------------------------------------------").AppendLine()
                             dy_iERLStatus = 840
@@ -290,13 +288,11 @@ Module mod_scanroutine
                         dy_iERLStatus = 1050
                     Else
                         dy_iERLStatus = 1060
-                        dy_ListScanRoutineDataItemOld = New List(Of cls_ListScanRoutineData)
                         dy_iERLStatus = 1070
                         ' Changes to iBinfilemodus, iScanOnlyLastXHour or bProjectActive alone do
                         ' not produce 3.
                         For Each dy_ListScanRoutineDataItem As cls_ListScanRoutineData In gl_ListScanRoutineData
                             dy_iERLStatus = 1080
-                            dy_ListScanRoutineDataItemOld = New List(Of cls_ListScanRoutineData)
                             dy_iERLStatus = 1090
                             dy_ListScanRoutineDataItemOld = gl_ListScanRoutineDataOld.FindAll(Function(y As cls_ListScanRoutineData) y.sProjectName = dy_ListScanRoutineDataItem.sProjectName)
                             dy_iERLStatus = 1100
@@ -463,10 +459,9 @@ Module mod_scanroutine
                 ' and returns 100.
                 Dim aryFi As IO.FileInfo() = di.GetFiles(dy_sFilename, IO.SearchOption.AllDirectories)
                 dy_iERLStatus = 370
-                Dim aryFi2 As IO.FileInfo() = aryFi
 
                 Dim fi As IO.FileInfo
-                For Each fi In aryFi2
+                For Each fi In aryFi
                     dy_iERLStatus = 380
                     If ListItemScanRoutineData.iBinfilemodus = 1 Then
                         dy_iERLStatus = 390
@@ -567,7 +562,6 @@ Module mod_scanroutine
                     dy_iERLStatus = 760
                     If dy_bFound = False Then
                         dy_iERLStatus = 770
-                        dy_ListConvertFileStack = New List(Of cls_ListConvertFileStack)
                         dy_iERLStatus = 780
                         ' Duplicates are matched on file name and project name only, so a file
                         ' with the same name in another subfolder counts as already queued. The
