@@ -183,7 +183,6 @@ Friend Class DBConnectionDialogForm
             G.DrawString(_DialogTitle, TitleFont, Brushes.Black, 10, 10)
             G.DrawString(_DialogTitle, TitleFont, Brushes.White, 9, 9)
         End Using
-        G = Nothing
 
     End Sub
 

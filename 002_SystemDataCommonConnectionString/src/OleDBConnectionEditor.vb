@@ -31,8 +31,7 @@ Public Class OleDBConnectionEditor
 
     Public Overrides ReadOnly Property PreferedSize() As System.Drawing.Size
         Get
-            Dim sz As New Size(310, 252)
-            Return sz
+            Return New Size(310, 252)
         End Get
     End Property
 
@@ -230,7 +229,7 @@ Public Class OleDBConnectionEditor
     End Function
 
     Private Sub LoadProviders()
-        Dim DS As New DataTable
+        Dim DS As DataTable
 
         ' Providers are enumerated only once. A later Load keeps the existing list.
         If OleDbProvidersCombo.Items.Count > 0 Then
