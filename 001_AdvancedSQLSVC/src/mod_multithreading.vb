@@ -108,7 +108,7 @@ Module mod_multithreading
     ''' fkt_scanloadSettings(False).
     ''' </summary>
     Private Sub Sub_ThreadsReadSettings()
-        Dim dy_Result As String
+        Dim dy_Result As Integer
 10:     Dim UPT_Log As New System.Text.StringBuilder
 30:     UPT_Log.Append("mod_multithreading.Sub_ThreadsReadSettings").AppendLine()
 
